@@ -17,7 +17,7 @@ Public Class Form1
     Public Sub ChangeTexts(ByVal length As Long, ByVal position As Integer, ByVal percent As Integer, ByVal speed As Double)
         Label3.Text = "File Size: " & Math.Round(length / 1024, 2) & " KB"
         Label5.Text = "Downloading: " & TextBox1.Text
-        Label4.Text = "Downloaded " & Math.Round(position / 1024, 2) & " KB of " & Math.Round(length / 1024, 2) & "KB (" & ProgressBar1.Value & "%)"
+        Label4.Text = "Downloaded " & Math.Round(position / 1024, 2) & " KB of " & Math.Round(length / 1024, 2) & "KB (" & percent & "%)"
         If (speed = -1) Then
             Label2.Text = "Speed: calculating..."
         Else
@@ -27,11 +27,13 @@ Public Class Form1
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        ' One download at a time: a click while the worker is busy is ignored.
+        If BackgroundWorker1.IsBusy Then Return
         If TextBox1.Text <> "" AndAlso TextBox1.Text.StartsWith("http://") Then
             If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 whereToSave = SaveFileDialog1.FileName
                 SaveFileDialog1.FileName = ""
-                BackgroundWorker1.RunWorkerAsync()
+                BackgroundWorker1.RunWorkerAsync(TextBox1.Text)
             End If
         Else
             MessageBox.Show("Please insert valid URL for download", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -42,7 +44,7 @@ Public Class Form1
         Dim Wreq As HttpWebRequest
         Dim Wresp As HttpWebResponse
         Try
-            Wreq = DirectCast(WebRequest.Create(TextBox1.Text), HttpWebRequest)
+            Wreq = DirectCast(WebRequest.Create(CStr(e.Argument)), HttpWebRequest)
             Wresp = DirectCast(Wreq.GetResponse(), HttpWebResponse)
         Catch ex As Exception
             MessageBox.Show("An error occurred while downloading file. Possibe causes:" & vbCrLf & "1) File doesn't exist" & vbCrLf & "2) Remote server error", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -62,43 +64,55 @@ Public Class Form1
         ' reads are timed.
         Dim lastSpeed As Double = -1
         Dim counter As Integer = 0
+        Dim timedBytes As Long = 0
 
-        While True
-            ' On cancellation the loop exits, the streams are closed and completion is still
-            ' reported.
-            If BackgroundWorker1.CancellationPending Then Exit While
+        Try
+            While True
+                ' On cancellation the loop exits, the streams are closed and completion is still
+                ' reported.
+                If BackgroundWorker1.CancellationPending Then Exit While
 
-            timer.Start()
+                timer.Start()
 
-            Dim buffer(4095) As Byte
-            Dim ret As Integer = Wresp.GetResponseStream().Read(buffer, 0, 4096)
-            Dim position As Integer
-            ' position is declared inside the loop without an initializer, so Visual Basic keeps
-            ' its value across passes and it adds up every byte read so far.
-            position = position + ret
-            ' ContentLength is -1 when the server sends no length, and percent then stays 100.
-            ' With length 2048 and position 1024 it is 50.
-            Dim percent As Short = 100
-            If length > 0 Then percent = CShort(Math.Round((position * 100.0) / length, 0))
+                Dim buffer(4095) As Byte
+                Dim ret As Integer = Wresp.GetResponseStream().Read(buffer, 0, 4096)
+                Dim position As Integer
+                ' position is declared inside the loop without an initializer, so Visual Basic keeps
+                ' its value across passes and it adds up every byte read so far.
+                position = position + ret
+                ' ContentLength is -1 when the server sends no length, and percent then stays 100.
+                ' With length 2048 and position 1024 it is 50.
+                Dim percent As Short = 100
+                If length > 0 Then percent = CShort(Math.Round((position * 100.0) / length, 0))
 
-            Invoke(del, length, position, percent, CInt(Math.Round(lastSpeed)))
-            If (ret = 0) Then
-                Exit While
-            End If
-            fileStream.Write(buffer, 0, ret)
+                Invoke(del, length, position, percent, CInt(Math.Round(lastSpeed)))
+                If (ret = 0) Then
+                    ' A connection that closes before ContentLength bytes have arrived is an error,
+                    ' not a finished download.
+                    If length > 0 AndAlso position < length Then Throw New IOException("The connection closed before the whole file arrived.")
+                    Exit While
+                End If
+                fileStream.Write(buffer, 0, ret)
+                timedBytes = timedBytes + ret
 
-            timer.Stop()
-            counter = counter + 1
-            If (counter >= 5) Then
-                ' 20 * 1024 is five reads of 4096 bytes; five reads in 400 ms give 20480 / 0.4 =
-                ' 51200 bytes/s, shown as 50 KB/s. The zero check avoids dividing by zero.
-                If timer.ElapsedMilliseconds > 0 Then lastSpeed = 20 * 1024 / (timer.ElapsedMilliseconds / 1000)
-                timer.Reset()
-                counter = 0
-            End If
-        End While
-        Wresp.GetResponseStream().Close()
-        fileStream.Close()
+                timer.Stop()
+                counter = counter + 1
+                If (counter >= 5) Then
+                    ' timedBytes counts what the five reads returned; 20480 bytes in 400 ms give
+                    ' 20480 / 0.4 = 51200 bytes/s, shown as 50 KB/s. The zero check avoids dividing
+                    ' by zero.
+                    If timer.ElapsedMilliseconds > 0 Then lastSpeed = timedBytes / (timer.ElapsedMilliseconds / 1000)
+                    timer.Reset()
+                    counter = 0
+                    timedBytes = 0
+                End If
+            End While
+        Finally
+            ' A read that fails or ends early still closes both streams, so the file keeps every
+            ' byte that arrived and is not left open.
+            Wresp.GetResponseStream().Close()
+            fileStream.Close()
+        End Try
         Dim comp As DownloadCompleteSafe = New DownloadCompleteSafe(AddressOf DownloadComplete)
         Invoke(comp, False)
     End Sub

@@ -24,7 +24,8 @@ Public Class Form1Tests
         probe.Stop()
     End Function
 
-    ' Serves body with its Content-Length at /file, and 404 at any other path.
+    ' Serves body with its Content-Length at /file, the first half of body with the whole
+    ' Content-Length at /half, and 404 at any other path.
     Private Shared Function Serve(ByVal body As Byte()) As HttpListener
         Dim listener As New HttpListener()
         listener.Prefixes.Add("http://127.0.0.1:" & FreePort() & "/")
@@ -36,6 +37,11 @@ Public Class Form1Tests
                                              If context.Request.Url.AbsolutePath = "/file" Then
                                                  context.Response.ContentLength64 = body.Length
                                                  context.Response.OutputStream.Write(body, 0, body.Length)
+                                             ElseIf context.Request.Url.AbsolutePath = "/half" Then
+                                                 context.Response.ContentLength64 = body.Length
+                                                 context.Response.OutputStream.Write(body, 0, body.Length \ 2)
+                                                 context.Response.Abort()
+                                                 Continue While
                                              Else
                                                  context.Response.StatusCode = 404
                                              End If
@@ -50,9 +56,10 @@ Public Class Form1Tests
         Return listener
     End Function
 
-    ' Puts text into the named text box, clicks the named button and waits, 30 s at most, until
-    ' the expected number of messages has been shown.
-    Private Shared Function Click(ByVal textBox As String, ByVal text As String, ByVal button As String, ByVal savePath As String, ByVal messages As Integer) As Outcome
+    ' Puts text into the named text box, clicks the named button (twice in a row for a double
+    ' click) and waits, 30 s at most, until the expected number of messages has been shown and the
+    ' download worker is idle. An exception out of a click is recorded as a message.
+    Private Shared Function Click(ByVal textBox As String, ByVal text As String, ByVal button As String, ByVal savePath As String, ByVal messages As Integer, Optional ByVal clicks As Integer = 1) As Outcome
         Dim outcome As New Outcome()
         Dim ui As New Thread(Sub()
                                  Dim form As New WindowsApplication1.Form1()
@@ -62,9 +69,19 @@ Public Class Form1Tests
                                  AddHandler timer.Tick, Sub() Answer(form, savePath, outcome, answered)
                                  timer.Start()
                                  form.Controls(textBox).Text = text
-                                 CType(form.Controls(button), Button).PerformClick()
+                                 ' Mono's WindowsFormsSynchronizationContext posts only to the first UI thread of the
+                                 ' process, so the worker here reports its end through a plain context.
+                                 SynchronizationContext.SetSynchronizationContext(New SynchronizationContext())
+                                 Try
+                                     For i = 1 To clicks
+                                         CType(form.Controls(button), Button).PerformClick()
+                                     Next
+                                 Catch ex As Exception
+                                     outcome.Messages.Add(ex.Message)
+                                 End Try
+                                 Dim worker = CType(form.GetType().GetProperty("BackgroundWorker1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), System.ComponentModel.BackgroundWorker)
                                  Dim waited = Stopwatch.StartNew()
-                                 While outcome.Messages.Count < messages AndAlso waited.Elapsed.TotalSeconds < 30
+                                 While (outcome.Messages.Count < messages OrElse worker.IsBusy) AndAlso waited.Elapsed.TotalSeconds < 30
                                      Application.DoEvents()
                                      Thread.Sleep(10)
                                  End While
@@ -83,12 +100,15 @@ Public Class Form1Tests
 
     Private Shared Sub Answer(ByVal main As Form, ByVal savePath As String, ByVal outcome As Outcome, ByVal answered As HashSet(Of Form))
         For Each shown As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If shown Is main OrElse Not answered.Add(shown) Then Continue For
+            If shown Is main Then Continue For
+            ' The save dialog is one form shown again on each click, and it closes at once when
+            ' answered, with savePath the first time and a path of its own after that; a message
+            ' box closes later, so it is answered only once.
             If shown.Text = "Save As" Then
                 outcome.SaveDialogs += 1
-                shown.Controls.OfType(Of ComboBox)().First(Function(box) box.GetType() Is GetType(ComboBox) AndAlso box.DropDownStyle = ComboBoxStyle.DropDown).Text = savePath
+                shown.Controls.OfType(Of ComboBox)().First(Function(box) box.GetType() Is GetType(ComboBox) AndAlso box.DropDownStyle = ComboBoxStyle.DropDown).Text = If(outcome.SaveDialogs = 1, savePath, savePath & outcome.SaveDialogs)
                 shown.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
-            ElseIf shown.GetType().Name = "MessageBoxForm" Then
+            ElseIf shown.GetType().Name = "MessageBoxForm" AndAlso answered.Add(shown) Then
                 ' The message box draws its text itself; Mono keeps it in this field.
                 outcome.Messages.Add(CStr(shown.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(shown)))
                 shown.BeginInvoke(New MethodInvoker(AddressOf shown.Close))
@@ -117,6 +137,14 @@ Public Class Form1Tests
             Assert.Equal("Downloading: " & url, outcome.Texts("Label5"))
             Assert.StartsWith("Speed: ", outcome.Texts("Label2"))
             Assert.Equal("0", outcome.Texts("ProgressBar1"))
+
+            ' A second click while the download runs is ignored: one save dialog, one download.
+            Dim again = NewPath()
+            Dim twice = Click("TextBox1", url, "Button1", again, 1, 2)
+            Assert.Equal(1, twice.SaveDialogs)
+            Assert.Equal({"Successfully downloaded!"}, twice.Messages)
+            Assert.Equal(body, File.ReadAllBytes(again))
+            File.Delete(again)
         End Using
         File.Delete(target)
     End Sub
@@ -124,7 +152,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub DownloadRefusesBadUrlsAndWritesNothingOnServerError()
         Dim target = NewPath()
-        Using server = Serve(New Byte() {1})
+        Using server = Serve(New Byte() {1, 2})
             Dim secure = server.Prefixes.First().Replace("http://", "https://") & "file"
             For Each url In {"", secure}
                 Dim refused = Click("TextBox1", url, "Button1", target, 1)
@@ -137,7 +165,13 @@ Public Class Form1Tests
             Assert.Single(missing.Messages)
             Assert.StartsWith("An error occurred while downloading file.", missing.Messages(0))
             Assert.False(File.Exists(target))
+
+            ' A connection that drops half way is no success, and the file keeps, closed, what came.
+            Dim half = Click("TextBox1", server.Prefixes.First() & "half", "Button1", target, 0)
+            Assert.Empty(half.Messages)
+            Assert.Equal({CByte(1)}, File.ReadAllBytes(target))
         End Using
+        File.Delete(target)
     End Sub
 
     <Fact>
