@@ -83,9 +83,9 @@ Public Class Form1
                 ' ContentLength is -1 when the server sends no length, and percent then stays 100.
                 ' With length 2048 and position 1024 it is 50.
                 Dim percent As Short = 100
-                If length > 0 Then percent = CShort(Math.Round((position * 100.0) / length, 0))
+                If length > 0 Then percent = CShort((position * 100.0) / length)
 
-                Invoke(del, length, position, percent, CInt(Math.Round(lastSpeed)))
+                Invoke(del, length, position, percent, CInt(lastSpeed))
                 If (ret = 0) Then
                     ' A connection that closes before ContentLength bytes have arrived is an error,
                     ' not a finished download.
